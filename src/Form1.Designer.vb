@@ -27,7 +27,7 @@ Partial Class Form1
         Me.AddItemToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AddItem2ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.DelRowToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.OveToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MoveRowUpToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MoveRowDownToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.C1FlexGrid1 = New C1.Win.C1FlexGrid.C1FlexGrid()
         Me.MenuStrip1.SuspendLayout()
@@ -37,7 +37,7 @@ Partial Class Form1
         'MenuStrip1
         '
         Me.MenuStrip1.ImageScalingSize = New System.Drawing.Size(20, 20)
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AddItemToolStripMenuItem, Me.AddItem2ToolStripMenuItem, Me.DelRowToolStripMenuItem, Me.OveToolStripMenuItem, Me.MoveRowDownToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AddItemToolStripMenuItem, Me.AddItem2ToolStripMenuItem, Me.DelRowToolStripMenuItem, Me.MoveRowUpToolStripMenuItem, Me.MoveRowDownToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Padding = New System.Windows.Forms.Padding(4, 2, 0, 2)
@@ -64,11 +64,11 @@ Partial Class Form1
         Me.DelRowToolStripMenuItem.Size = New System.Drawing.Size(62, 23)
         Me.DelRowToolStripMenuItem.Text = "Del Row"
         '
-        'OveToolStripMenuItem
+        'MoveRowUpToolStripMenuItem
         '
-        Me.OveToolStripMenuItem.Name = "OveToolStripMenuItem"
-        Me.OveToolStripMenuItem.Size = New System.Drawing.Size(92, 23)
-        Me.OveToolStripMenuItem.Text = "Move Row up"
+        Me.MoveRowUpToolStripMenuItem.Name = "MoveRowUpToolStripMenuItem"
+        Me.MoveRowUpToolStripMenuItem.Size = New System.Drawing.Size(92, 23)
+        Me.MoveRowUpToolStripMenuItem.Text = "Move Row up"
         '
         'MoveRowDownToolStripMenuItem
         '
@@ -123,7 +123,7 @@ Partial Class Form1
     Friend WithEvents AddItemToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents AddItem2ToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents DelRowToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents OveToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents MoveRowUpToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents MoveRowDownToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents C1FlexGrid1 As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

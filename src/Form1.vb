@@ -128,7 +128,7 @@ Public Class Form1
         Next
     End Sub
 
-    Private Sub OveToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OveToolStripMenuItem.Click
+    Private Sub MoveRowUpToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MoveRowUpToolStripMenuItem.Click
         ' Row 1 cannot move up, since its target would be row 0.
         If C1FlexGrid1.Row > 1 Then
             Dim lastIndex = C1FlexGrid1.Row

@@ -32,9 +32,9 @@ Public Class Form1Tests
     <InlineData(5, "AddItemToolStripMenuItem", ",Management12++#,Kall,asdasd,,2324++#,we234,234,werwer")>
     <InlineData(2, "AddItem2ToolStripMenuItem", ",Management12++#,,Kall,asdasd,2324++#,we234,234,werwer")>
     <InlineData(2, "DelRowToolStripMenuItem", ",Kall,asdasd,2324++#,we234,234,werwer")>
-    <InlineData(5, "OveToolStripMenuItem", ",Management12++#,Kall,2324++#,asdasd,we234,234,werwer")>
+    <InlineData(5, "MoveRowUpToolStripMenuItem", ",Management12++#,Kall,2324++#,asdasd,we234,234,werwer")>
     <InlineData(2, "MoveRowDownToolStripMenuItem", ",Kall,Management12++#,asdasd,2324++#,we234,234,werwer")>
-    <InlineData(1, "OveToolStripMenuItem", Start)>
+    <InlineData(1, "MoveRowUpToolStripMenuItem", Start)>
     <InlineData(8, "MoveRowDownToolStripMenuItem", Start)>
     Public Sub MenuCommandMovesRowsAndTheirMerges(row As Integer, item As String, expected As String)
         Using f = Open()
