@@ -25,7 +25,7 @@ Partial Class Form1
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form1))
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.AddItemToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.AddItem2ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AddItemBelowToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.DelRowToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MoveRowUpToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MoveRowDownToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -37,7 +37,7 @@ Partial Class Form1
         'MenuStrip1
         '
         Me.MenuStrip1.ImageScalingSize = New System.Drawing.Size(20, 20)
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AddItemToolStripMenuItem, Me.AddItem2ToolStripMenuItem, Me.DelRowToolStripMenuItem, Me.MoveRowUpToolStripMenuItem, Me.MoveRowDownToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AddItemToolStripMenuItem, Me.AddItemBelowToolStripMenuItem, Me.DelRowToolStripMenuItem, Me.MoveRowUpToolStripMenuItem, Me.MoveRowDownToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Padding = New System.Windows.Forms.Padding(4, 2, 0, 2)
@@ -52,11 +52,11 @@ Partial Class Form1
         Me.AddItemToolStripMenuItem.Size = New System.Drawing.Size(119, 23)
         Me.AddItemToolStripMenuItem.Text = "Add Item above"
         '
-        'AddItem2ToolStripMenuItem
+        'AddItemBelowToolStripMenuItem
         '
-        Me.AddItem2ToolStripMenuItem.Name = "AddItem2ToolStripMenuItem"
-        Me.AddItem2ToolStripMenuItem.Size = New System.Drawing.Size(103, 23)
-        Me.AddItem2ToolStripMenuItem.Text = "Add Item below"
+        Me.AddItemBelowToolStripMenuItem.Name = "AddItemBelowToolStripMenuItem"
+        Me.AddItemBelowToolStripMenuItem.Size = New System.Drawing.Size(103, 23)
+        Me.AddItemBelowToolStripMenuItem.Text = "Add Item below"
         '
         'DelRowToolStripMenuItem
         '
@@ -121,7 +121,7 @@ Partial Class Form1
 
     Friend WithEvents MenuStrip1 As MenuStrip
     Friend WithEvents AddItemToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents AddItem2ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents AddItemBelowToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents DelRowToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents MoveRowUpToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents MoveRowDownToolStripMenuItem As ToolStripMenuItem

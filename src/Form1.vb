@@ -77,7 +77,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub AddItem2ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AddItem2ToolStripMenuItem.Click
+    Private Sub AddItemBelowToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AddItemBelowToolStripMenuItem.Click
         ' Inserting at Row + 1 leaves the current row and its ranges in place.
         Dim nIndex As Integer = C1FlexGrid1.Row + 1
 

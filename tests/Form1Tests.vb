@@ -30,7 +30,7 @@ Public Class Form1Tests
 
     <Theory>
     <InlineData(5, "AddItemToolStripMenuItem", ",Management12++#,Kall,asdasd,,2324++#,we234,234,werwer")>
-    <InlineData(2, "AddItem2ToolStripMenuItem", ",Management12++#,,Kall,asdasd,2324++#,we234,234,werwer")>
+    <InlineData(2, "AddItemBelowToolStripMenuItem", ",Management12++#,,Kall,asdasd,2324++#,we234,234,werwer")>
     <InlineData(2, "DelRowToolStripMenuItem", ",Kall,asdasd,2324++#,we234,234,werwer")>
     <InlineData(5, "MoveRowUpToolStripMenuItem", ",Management12++#,Kall,2324++#,asdasd,we234,234,werwer")>
     <InlineData(2, "MoveRowDownToolStripMenuItem", ",Kall,Management12++#,asdasd,2324++#,we234,234,werwer")>
