@@ -14,8 +14,8 @@ Public Class Form1
         C1FlexGrid1.AddItem(New Object() {"", 6, "Billy", "Finance", "234"})
         C1FlexGrid1.AddItem(New Object() {"", 7, "Hunter", "Finance", "werwer"})
 
-        addmerge(2)
-        addmerge(5)
+        AddMerge(2)
+        AddMerge(5)
 
         AddHandler C1FlexGrid1.AfterEdit, Sub(s, ex)
                                               MsgBox("After Edit")
@@ -27,7 +27,7 @@ Public Class Form1
     ''' KontoNr to 12 a string style based on Frozen. The ranges are stored by row index, so every
     ''' row insert, delete or move below must shift them.
     ''' </summary>
-    Private Sub addmerge(nRow As Int16)
+    Private Sub AddMerge(nRow As Integer)
         C1FlexGrid1.MergedRanges.Add(C1FlexGrid1.GetCellRange(nRow, C1FlexGrid1.Cols("KontoNr").Index, nRow, C1FlexGrid1.Cols("Konto").Index))
         C1FlexGrid1.MergedRanges.Add(C1FlexGrid1.GetCellRange(nRow, C1FlexGrid1.Cols("Beschreibung").Index, nRow, C1FlexGrid1.Cols("12").Index))
 
